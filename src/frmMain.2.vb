@@ -278,6 +278,12 @@ Partial Public Class frmMain
             Catch ex As Exception
             End Try
 
+            ' Caller-ID records are read from the serial port on this thread for as long as the
+            ' program runs, across every close and reopen of the port.
+            Dim tPollSerialPort As New Thread(AddressOf PollSerialPort)
+            tPollSerialPort.IsBackground = True
+            tPollSerialPort.Start()
+
             Call DoWaitForCalls()
         End If
 
@@ -379,7 +385,137 @@ Partial Public Class frmMain
         Call DelayHideStatus()
     End Sub
 
+    Private Sub DoStopWaitForCalls(ByVal StatusText As String)
+        Try
+            SerialPort1.Close()
+        Catch ex As Exception
+        End Try
+        ' A red status lets a click on it start monitoring again.
+        lblStatusInfo.Text = StatusText
+        lblStatusInfo.ForeColor = Color.Red
+        imgRunning.Visible = False
+    End Sub
+
 #Region " WindowForm Controls "
+
+    Private Sub ShowStatus()
+        ' The whole window comes on screen against the right edge.
+        IsLegitShowHide = True
+        Me.Left = Screen.PrimaryScreen.Bounds.Right - Me.Width
+        IsLegitShowHide = False
+    End Sub
+
+    Private Sub HideStatus()
+        ' Only the 9-pixel strip that Load leaves stays on screen.
+        IsLegitShowHide = True
+        Me.Left = Screen.PrimaryScreen.Bounds.Right - 9
+        IsLegitShowHide = False
+    End Sub
+
+    Private Sub DelayHideStatus()
+        ' One waiting thread at a time, so calls made while it waits do not pile up.
+        If InDelayHideStatusFunction Then Exit Sub
+        InDelayHideStatusFunction = True
+        Dim tDelayHideStatus As New Thread(AddressOf DelayHideStatusActual)
+        tDelayHideStatus.IsBackground = True
+        tDelayHideStatus.Start()
+    End Sub
+
+    Private Sub DelayHideStatusActual()
+        Dim IdleTime As Integer = 0
+        ' The window hides once it has been left alone for three seconds: the mouse away from it,
+        ' its menu closed and no dialog of the program open.
+        Do While IdleTime < 3000
+            Thread.Sleep(250)
+            If Me.Bounds.Contains(Cursor.Position) OrElse ContextMenuStrip1.Visible OrElse Application.OpenForms.Count > 1 Then
+                IdleTime = 0
+            Else
+                IdleTime += 250
+            End If
+        Loop
+        HideStatus()
+        InDelayHideStatusFunction = False
+    End Sub
+
+    Private Sub frmMain_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
+        If Not IgnoreMeMouseInOutEvents Then ShowStatus()
+    End Sub
+
+    Private Sub frmMain_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
+        If Not IgnoreMeMouseInOutEvents Then DelayHideStatus()
+    End Sub
+
+    Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click, mnuExit.Click
+        ' FormClosing asks first and tells the viewers that this host exits.
+        Me.Close()
+    End Sub
+
+    Private Sub cmdClose_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.MouseLeave
+        cmdClose.Image = ImageList1.Images("Close_Flat.gif")
+    End Sub
+
+    Private Sub cmdClose_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdClose.MouseUp
+        cmdClose.Image = ImageList1.Images("Close_PoppedUp.gif")
+    End Sub
+
+    Private Sub cmdMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMenu.Click
+        ContextMenuStrip1.Show(cmdMenu, 0, cmdMenu.Height)
+    End Sub
+
+    Private Sub cmdMenu_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMenu.MouseLeave
+        cmdMenu.Image = ImageList1.Images("Menu_Flat.gif")
+    End Sub
+
+    Private Sub cmdMenu_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cmdMenu.MouseUp
+        cmdMenu.Image = ImageList1.Images("Menu_PoppedUp.gif")
+    End Sub
+
+    Private Sub mnuHelpAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpAbout.Click
+        Dim About As New About()
+        About.ShowDialog(Me)
+        About.Dispose()
+    End Sub
+
+    Private Sub mnuHelpIndex_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpIndex.Click
+        Help.ShowHelpIndex(Me, "http://www.product-site.example")
+    End Sub
+
+    Private Sub mnuHelpSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpSearch.Click
+        Help.ShowHelp(Me, "http://www.product-site.example", HelpNavigator.Find, "")
+    End Sub
+
+    Private Sub mnuTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTest.Click
+        ' A sample record takes the path of one from the modem, on its own thread.
+        Dim tDemoCall As New Thread(AddressOf ProcessCallerIDData)
+        tDemoCall.Start("DATE=" & Format(Now, "MMdd") & vbCrLf & "TIME=" & Format(Now, "HHmm") & vbCrLf & "NMBR=5551234567" & vbCrLf & "NAME=DEMO CALLER")
+    End Sub
+
+    Private Sub mnuToolsSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsSettings.Click
+        DoStopWaitForCalls("Not Monitoring Calls - Configuring")
+        Settings.ShowDialog()
+        ' Saved settings are read again so that monitoring restarts with them.
+        If Not Settings.Canceled Then LoadConfiguredSettings()
+        Settings.Dispose()
+        DoWaitForCalls()
+    End Sub
+
+    Private Sub mnuViewAllCalls_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewAllCalls.Click
+        ' A plain read-only grid over the call log that CallHistory.xml holds.
+        Dim frmCallHistory As New Form
+        Dim dgvCallHistory As New DataGridView
+        dgvCallHistory.Dock = DockStyle.Fill
+        dgvCallHistory.ReadOnly = True
+        dgvCallHistory.AllowUserToAddRows = False
+        dgvCallHistory.AllowUserToDeleteRows = False
+        dgvCallHistory.DataSource = dsHistoryCalls.Tables(0)
+        frmCallHistory.Text = "Call History"
+        frmCallHistory.Size = New Size(700, 400)
+        frmCallHistory.StartPosition = FormStartPosition.CenterScreen
+        frmCallHistory.Controls.Add(dgvCallHistory)
+        frmCallHistory.ShowDialog(Me)
+        frmCallHistory.Dispose()
+    End Sub
+
 #End Region
 
 End Class

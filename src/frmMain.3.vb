@@ -183,6 +183,43 @@ Partial Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' Runs for the life of the program. Mono's SerialPort never raises DataReceived, so the port
+    ''' is polled while it is open. Each complete line is looked at once: the DATE=, TIME=, NMBR=
+    ''' and NAME= lines make up one record, which goes to ProcessCallerIDData when its NAME= line
+    ''' ends, and chatter such as OK and RING is dropped.
+    ''' </summary>
+    Private Sub PollSerialPort()
+        Dim LineEnd As Integer
+        Dim Line As String
+        Dim CallerIDRecord As String = ""
+
+        SerialData = ""
+        Do
+            Try
+                If SerialPort1.IsOpen AndAlso SerialPort1.BytesToRead > 0 Then
+                    SerialData &= SerialPort1.ReadExisting()
+                End If
+                LineEnd = SerialData.IndexOfAny(New Char() {ControlChars.Cr, ControlChars.Lf})
+                Do While LineEnd > -1
+                    Line = SerialData.Substring(0, LineEnd).Trim
+                    SerialData = SerialData.Substring(LineEnd + 1)
+                    If Line.StartsWith("DATE=") Then CallerIDRecord = ""
+                    If Line.StartsWith("DATE=") Or Line.StartsWith("TIME=") Or Line.StartsWith("NMBR=") Or Line.StartsWith("NAME=") Then
+                        CallerIDRecord &= Line & vbCrLf
+                    End If
+                    If Line.StartsWith("NAME=") Then
+                        ProcessCallerIDData(CallerIDRecord)
+                        CallerIDRecord = ""
+                    End If
+                    LineEnd = SerialData.IndexOfAny(New Char() {ControlChars.Cr, ControlChars.Lf})
+                Loop
+            Catch ex As Exception
+            End Try
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
     Private Sub SerialPort1_PinChanged(ByVal sender As System.Object, ByVal e As System.IO.Ports.SerialPinChangedEventArgs) Handles SerialPort1.PinChanged
 
         Select Case e.EventType
@@ -250,6 +287,27 @@ Partial Public Class frmMain
         DoStopWaitForCalls("Not Monitoring Calls - Configuring")
         ConfigCallerLimits.ShowDialog()
         ConfigCallerLimits.Dispose()
+        DoWaitForCalls()
+    End Sub
+
+    Private Sub mnuToolsAutoHangup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsAutoHangup.Click
+        DoStopWaitForCalls("Not Monitoring Calls - Configuring")
+        ConfigAutoHangup.ShowDialog()
+        ConfigAutoHangup.Dispose()
+        DoWaitForCalls()
+    End Sub
+
+    Private Sub mnuToolsNameChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsNameChange.Click
+        DoStopWaitForCalls("Not Monitoring Calls - Configuring")
+        ConfigNameCorrect.ShowDialog()
+        ConfigNameCorrect.Dispose()
+        DoWaitForCalls()
+    End Sub
+
+    Private Sub mnuToolsEmailAlerts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsEmailAlerts.Click
+        DoStopWaitForCalls("Not Monitoring Calls - Configuring")
+        ConfigEmailAlerts.ShowDialog()
+        ConfigEmailAlerts.Dispose()
         DoWaitForCalls()
     End Sub
 
@@ -512,6 +570,11 @@ Partial Public Class frmMain
 
     End Sub
 
+    Private Sub frmMain_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        ' The drag keeps the point where the window was grabbed.
+        If e.Button = Windows.Forms.MouseButtons.Left Then LastMouseDownY = e.Y
+    End Sub
+
     Private Sub frmMain_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
 
         IsMovingWindow = False
@@ -530,6 +593,28 @@ Partial Public Class frmMain
         Catch ex As Exception
 
         End Try
+    End Sub
+
+    Private Sub mnuViewRecentCalls_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewRecentCalls.Click
+        Dim tSlide As New Thread(AddressOf SlideRecentCallsPanel)
+        If picRecentCalls.Top = -318 Then
+            ' The window grows to hold Panel1 before the list slides down into it.
+            Me.Height = Panel1.Top + Panel1.Height
+            tSlide.Start(0)
+        Else
+            tSlide.Start(-318)
+        End If
+    End Sub
+
+    Private Sub SlideRecentCallsPanel(ByVal TopPos As Object)
+        Dim CurrentPos As Integer = picRecentCalls.Top
+        ' The panel moves 20 pixels a step, then lands on TopPos.
+        Do While Math.Abs(CInt(TopPos) - CurrentPos) > 20
+            CurrentPos += CInt(IIf(CInt(TopPos) > CurrentPos, 20, -20))
+            SetRecentCallsPanelTopPos(CurrentPos)
+            Thread.Sleep(10)
+        Loop
+        SetRecentCallsPanelTopPos(CInt(TopPos))
     End Sub
 
     Private Sub SetRecentCallsPanelTopPos(ByVal TopPos As Integer)
@@ -682,15 +767,17 @@ Partial Public Class frmMain
                 arryClientSockets(UBound(arryClientSockets)) = NewClient
                 sResponse = "HTTP/1.1 200 OK" & vbCrLf & "Content-encoding: text/html" & vbCrLf & "Content-Length: 99999999999" & vbCrLf & vbCrLf
                 Dim State As StateObject
-                ' Every connection gets the header. STATUS_CONNECTED follows at once only when no
-                ' remote user name or password is set. Both branches start receiving before
-                ' sending, each into a separate StateObject from the one stored in the array.
+                ' Every connection gets the header. When no remote user name or password is set, the
+                ' client is authenticated at once and STATUS_CONNECTED follows, so SendDataToClients
+                ' reaches it. Both branches start receiving before sending, each into a separate
+                ' StateObject from the one stored in the array.
                 If Not (gRemoteUserName = "") Or Not (gRemotePassword = "") Then
                     State = New StateObject
                     State.workSocket = NewSocket
                     NewSocket.BeginReceive(State.buffer, 0, State.buffer.Length, System.Net.Sockets.SocketFlags.None, New AsyncCallback(AddressOf ServerSocket_Receive), State)
                     SendDataToClient(NewSocket, sResponse)
                 Else
+                    NewClient.IsAuthenticated = True
                     sResponse &= "STATUS_CONNECTED"
                     State = New StateObject
                     State.workSocket = NewSocket

@@ -11,6 +11,42 @@ Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form
 	
 	''' <summary>
+	''' The client side of the host's listener on port 1743. The request body carries the
+	''' credentials that ServerSocket_Receive checks, empty when Nothing, and the response stream is
+	''' read by WebRequestCallback.
+	''' </summary>
+	Private Sub ConnectToHost(ByVal UserName As String, ByVal Password As String)
+		Dim Body() As Byte
+		Dim RequestStream As Stream
+		
+		Try
+			lblStatusInfo.Text = "Connecting to " & gRemoteHost
+			lblStatusInfo.ForeColor = Color.LimeGreen
+			
+			GWC = CType(WebRequest.Create("http://" & gRemoteHost & ":1743/"), HttpWebRequest)
+			If gProxyAddress <> "" Then
+				GWC.Proxy = New WebProxy(gProxyAddress, gProxyPort)
+				GWC.Proxy.Credentials = New NetworkCredential(gProxyUsername, gProxyPassword)
+			Else
+				GWC.Proxy = Nothing
+			End If
+			GWC.Method = "POST"
+			Body = System.Text.Encoding.ASCII.GetBytes("CREDENTIALS:Username=" & UserName & "&Password=" & Password)
+			GWC.ContentLength = Body.Length
+			RequestStream = GWC.GetRequestStream
+			RequestStream.Write(Body, 0, Body.Length)
+			RequestStream.Close()
+			
+			GWC.BeginGetResponse(New AsyncCallback(AddressOf WebRequestCallback), GWC)
+		Catch ex As Exception
+			' A red status lets a click on it try again.
+			lblStatusInfo.Text = "Connection error"
+			lblStatusInfo.ForeColor = Color.Red
+			imgRunning.Visible = False
+		End Try
+	End Sub
+	
+	''' <summary>
 	''' Completion callback for the asynchronous GetResponse. It reads the response stream one
 	''' character at a time until shutdown, treating each burst of received text as one message.
 	''' </summary>
@@ -138,7 +174,7 @@ Partial Public Class frmMain
 									' keeps reading this stream afterwards.
 									System.Threading.Thread.Sleep(5500)
 									WebClientFirstTimeConnect = True
-									NewThread = New Thread(AddressOf ThreadedReconnectToHostWithArgs)
+									NewThread = New Thread(AddressOf ThreadedConnectToHostWithArgs)
 									NewThread.Start(CStr(LastAttemptedClientUserName & Chr(0) & LastAttemptedClientPassword))
 									NewThread = Nothing
 									imgRunning.Visible = False

@@ -22,6 +22,7 @@ Partial Public Class frmMain
     Friend WithEvents LimitHowOftenNAMECanCallToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents LimitHowOftenNUMBERCanCallToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents picLandscapeBillingAdvertisement As System.Windows.Forms.PictureBox
+    Friend WithEvents picMelneNiaAdvertisement As System.Windows.Forms.PictureBox
 
     ''' <summary>
     ''' Boolean fields start False, so this reads False until set explicitly.

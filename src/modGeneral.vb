@@ -564,8 +564,8 @@ Module modGeneral
                             If Not tmpCheckValue.ToUpper Like "*" & tmpCriteria.ToUpper Then runAutoCorrect = True
                         Case 6  'EXACTLY MATCHES
                             If tmpCheckValue.ToUpper = tmpCriteria.ToUpper Then runAutoCorrect = True
-                        Case 7  'IS EMPTY
-                            If tmpCheckValue.ToUpper = tmpCriteria.ToUpper Then runAutoCorrect = True
+                        Case 7  'DOES NOT EQUAL
+                            If tmpCheckValue.ToUpper <> tmpCriteria.ToUpper Then runAutoCorrect = True
                     End Select
 
                     If runAutoCorrect = True Then
@@ -679,8 +679,8 @@ Module modGeneral
                             If Not tmpCheckValue.ToUpper Like "*" & tmpCriteria.ToUpper Then runAutoHangup = True
                         Case 6  'EXACTLY MATCHES
                             If tmpCheckValue.ToUpper = tmpCriteria.ToUpper Then runAutoHangup = True
-                        Case 7  'IS EMPTY
-                            If tmpCheckValue.ToUpper = tmpCriteria.ToUpper Then runAutoHangup = True
+                        Case 7  'DOES NOT EQUAL
+                            If tmpCheckValue.ToUpper <> tmpCriteria.ToUpper Then runAutoHangup = True
                     End Select
 
                     If runAutoHangup = True Then

@@ -1,0 +1,152 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class AddEditAutoHangup
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.cmbFieldToAnalyze = New System.Windows.Forms.ComboBox
+        Me.cmdOperator = New System.Windows.Forms.ComboBox
+        Me.txtSearchCriteria = New System.Windows.Forms.TextBox
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.Label5 = New System.Windows.Forms.Label
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox
+        Me.cmdOK = New System.Windows.Forms.Button
+        Me.cmdCancel = New System.Windows.Forms.Button
+        Me.GroupBox1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(15, 31)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(229, 13)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "Each time a telephone call arrives, analyze the "
+        '
+        'cmbFieldToAnalyze
+        '
+        Me.cmbFieldToAnalyze.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbFieldToAnalyze.FormattingEnabled = True
+        Me.cmbFieldToAnalyze.Items.AddRange(New Object() {"Caller's Name", "Phone Number", "Date", "Time"})
+        Me.cmbFieldToAnalyze.Location = New System.Drawing.Point(250, 28)
+        Me.cmbFieldToAnalyze.Name = "cmbFieldToAnalyze"
+        Me.cmbFieldToAnalyze.Size = New System.Drawing.Size(97, 21)
+        Me.cmbFieldToAnalyze.TabIndex = 1
+        '
+        'cmdOperator
+        '
+        Me.cmdOperator.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmdOperator.FormattingEnabled = True
+        Me.cmdOperator.Items.AddRange(New Object() {"begins with", "does not begin with", "contains", "does not contain", "ends with", "does not end with", "equals", "does not equal"})
+        Me.cmdOperator.Location = New System.Drawing.Point(42, 53)
+        Me.cmdOperator.Name = "cmdOperator"
+        Me.cmdOperator.Size = New System.Drawing.Size(137, 21)
+        Me.cmdOperator.TabIndex = 3
+        '
+        'txtSearchCriteria
+        '
+        Me.txtSearchCriteria.Location = New System.Drawing.Point(185, 53)
+        Me.txtSearchCriteria.Name = "txtSearchCriteria"
+        Me.txtSearchCriteria.Size = New System.Drawing.Size(178, 20)
+        Me.txtSearchCriteria.TabIndex = 5
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(15, 56)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(21, 13)
+        Me.Label2.TabIndex = 11
+        Me.Label2.Text = "If it"
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(353, 31)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(29, 13)
+        Me.Label5.TabIndex = 12
+        Me.Label5.Text = "field."
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.txtSearchCriteria)
+        Me.GroupBox1.Controls.Add(Me.Label1)
+        Me.GroupBox1.Controls.Add(Me.Label5)
+        Me.GroupBox1.Controls.Add(Me.cmbFieldToAnalyze)
+        Me.GroupBox1.Controls.Add(Me.Label2)
+        Me.GroupBox1.Controls.Add(Me.cmdOperator)
+        Me.GroupBox1.Location = New System.Drawing.Point(12, 12)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(426, 92)
+        Me.GroupBox1.TabIndex = 14
+        Me.GroupBox1.TabStop = False
+        Me.GroupBox1.Text = "Criteria"
+        '
+        'cmdOK
+        '
+        Me.cmdOK.Location = New System.Drawing.Point(282, 118)
+        Me.cmdOK.Name = "cmdOK"
+        Me.cmdOK.Size = New System.Drawing.Size(75, 23)
+        Me.cmdOK.TabIndex = 16
+        Me.cmdOK.Text = "OK"
+        Me.cmdOK.UseVisualStyleBackColor = True
+        '
+        'cmdCancel
+        '
+        Me.cmdCancel.Location = New System.Drawing.Point(363, 118)
+        Me.cmdCancel.Name = "cmdCancel"
+        Me.cmdCancel.Size = New System.Drawing.Size(75, 23)
+        Me.cmdCancel.TabIndex = 15
+        Me.cmdCancel.Text = "Cancel"
+        Me.cmdCancel.UseVisualStyleBackColor = True
+        '
+        'AddEditAutoHangup
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(450, 150)
+        Me.Controls.Add(Me.cmdOK)
+        Me.Controls.Add(Me.cmdCancel)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "AddEditAutoHangup"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Select criteria"
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents cmbFieldToAnalyze As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdOperator As System.Windows.Forms.ComboBox
+    Friend WithEvents txtSearchCriteria As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdOK As System.Windows.Forms.Button
+    Friend WithEvents cmdCancel As System.Windows.Forms.Button
+End Class
