@@ -399,6 +399,11 @@ Partial Public Class frmMain
 #Region " WindowForm Controls "
 
     Private Sub ShowStatus()
+        ' Worker threads hand this to the window's own thread.
+        If MyBase.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf ShowStatus))
+            Exit Sub
+        End If
         ' The whole window comes on screen against the right edge.
         IsLegitShowHide = True
         Me.Left = Screen.PrimaryScreen.Bounds.Right - Me.Width
@@ -406,6 +411,11 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub HideStatus()
+        ' Worker threads hand this to the window's own thread.
+        If MyBase.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf HideStatus))
+            Exit Sub
+        End If
         ' Only the 9-pixel strip that Load leaves stays on screen.
         IsLegitShowHide = True
         Me.Left = Screen.PrimaryScreen.Bounds.Right - 9

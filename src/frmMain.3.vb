@@ -597,7 +597,7 @@ Partial Public Class frmMain
 
     Private Sub mnuViewRecentCalls_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewRecentCalls.Click
         Dim tSlide As New Thread(AddressOf SlideRecentCallsPanel)
-        If picRecentCalls.Top = -318 Then
+        If picRecentCalls.Top < 0 Then
             ' The window grows to hold Panel1 before the list slides down into it.
             Me.Height = Panel1.Top + Panel1.Height
             tSlide.Start(0)

@@ -111,11 +111,7 @@ Public Class ModemTests
             Assert.NotEqual("", ErrorText)
 
             f.BeginInvoke(New MethodInvoker(Sub() CallPrivate(f, "DoWaitForCalls")))
-            Dim Question As Form = Nothing
-            WaitFor(Function()
-                        Question = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(Open) Open.GetType().Name = "MessageBoxForm")
-                        Return Question IsNot Nothing
-                    End Function)
+            Dim Question As Form = OpenForm(Of Form)(Function(Open) Open.GetType().Name = "MessageBoxForm")
             Assert.Equal("Not Monitoring Calls - Error", f.lblStatusInfo.Text)
             Assert.Equal(Color.Red, f.lblStatusInfo.ForeColor)
             CloseForm(Question)

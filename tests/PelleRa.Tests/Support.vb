@@ -45,6 +45,8 @@ Friend Module Support
             HostForm = StartForm()
             WaitFor(Function() HostForm.lblStatusInfo.Text = "Monitoring calls")
         End If
+        ' One call at a time: a test starts once the last call has left the window.
+        WaitFor(Function() HostForm.lblCallerName.Text = "" OrElse HostForm.lblCallerName.Text = "Waiting...")
         Directory.SetCurrentDirectory(HostFolder)
         LoadConfiguredSettings()
         gRemoteUserName = ""
@@ -100,10 +102,10 @@ Friend Module Support
         Return ds.Tables(0).Select("CallerName = '" & Name & "'")
     End Function
 
-    Friend Function OpenForm(Of T As Form)() As T
+    Friend Function OpenForm(Of T As Form)(Optional ByVal Match As Func(Of T, Boolean) = Nothing) As T
         Dim Found As T = Nothing
         WaitFor(Function()
-                    Found = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                    Found = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(Open) Match Is Nothing OrElse Match(Open))
                     Return Found IsNot Nothing
                 End Function)
         Return Found
