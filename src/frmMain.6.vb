@@ -383,7 +383,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub picMelneNiaAdvertisement_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picMelneNiaAdvertisement.Click
+    Private Sub picMelneNiaAdvertisement_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picMelneNiaAdvertisement.Click, picLandscapeBillingAdvertisement.Click
         Try
             System.Diagnostics.Process.Start("http://www.product-site.example")
         Catch ex As Exception
