@@ -390,6 +390,12 @@ Partial Public Class frmMain
             SerialPort1.Close()
         Catch ex As Exception
         End Try
+        Try
+            ' A client's request to the host ends here, so that DoWaitForCalls does not leave it
+            ' reading beside the new one. GWC may never have been created.
+            GWC.Abort()
+        Catch ex As Exception
+        End Try
         ' A red status lets a click on it start monitoring again.
         lblStatusInfo.Text = StatusText
         lblStatusInfo.ForeColor = Color.Red

@@ -45,6 +45,33 @@ Public Class RemoteTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ViewerThatSavesItsSettingsLogsTheNextCallOnce()
+        UseHost()
+        NewFolder()
+        SaveSettings(Sub(s)
+                         s.chkActAsClient.Checked = True
+                         s.txtRemoteHost.Text = "localhost"
+                     End Sub)
+        ' The viewer runs in this process beside the host, so both log into the same DataSet.
+        Dim Viewer As frmMain = StartForm()
+        Try
+            WaitFor(Function() Viewer.lblStatusInfo.Text = "Monitoring remote calls")
+            Viewer.BeginInvoke(New MethodInvoker(Sub() CallPrivate(Viewer, "mnuToolsSettings_Click", Viewer, EventArgs.Empty)))
+            Dim s As Settings = OpenForm(Of Settings)()
+            s.Invoke(New MethodInvoker(AddressOf s.cmdOK.PerformClick))
+            WaitFor(Function() Viewer.lblStatusInfo.Text = "Monitoring remote calls")
+            SendToHost(CallerRecord("SAVED VIEWER", "5551230008"))
+
+            WaitFor(Function() dsHistoryCalls.Tables(0).Select("CallerName = 'SAVED VIEWER'").Length >= 2)
+            Thread.Sleep(2000)
+            Assert.Equal(2, dsHistoryCalls.Tables(0).Select("CallerName = 'SAVED VIEWER'").Length)
+        Finally
+            Viewer.Invoke(New MethodInvoker(Sub() CallPrivate(Viewer, "DoStopWaitForCalls", "")))
+            Viewer.Invoke(New MethodInvoker(AddressOf Viewer.Dispose))
+        End Try
+    End Sub
+
     <Theory>
     <InlineData("CREDENTIALS:Username=&Password=")>
     <InlineData("CREDENTIALS:Username=viewer&Password=wrong")>

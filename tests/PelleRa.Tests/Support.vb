@@ -54,7 +54,7 @@ Friend Module Support
         Return HostForm
     End Function
 
-    Private Function StartForm() As frmMain
+    Friend Function StartForm() As frmMain
         Dim f As frmMain = Nothing
         Dim Shown As New ManualResetEvent(False)
         Dim UIThread As New Thread(Sub()
