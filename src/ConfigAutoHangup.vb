@@ -36,7 +36,9 @@ Public Class ConfigAutoHangup
                     If Not IsDBNull(oDataRow.Item("SelectedOperator")) Then iSelectedOperator = CInt(oDataRow.Item("SelectedOperator"))
                     If Not IsDBNull(oDataRow.Item("SelectedSearchCriteria")) Then sSelectedSearchCriteria = CStr(oDataRow.Item("SelectedSearchCriteria"))
                     If (Not iSelectedFieldToAnalyze = -1 And Not iSelectedOperator = -1) Then
-                        ListView1.Items.Add(GetAutoCorrectDescription(iSelectedFieldToAnalyze, iSelectedOperator, sSelectedSearchCriteria))
+                        ' Each item keeps its row, since the rows not listed leave the list and table
+                        ' positions apart.
+                        ListView1.Items.Add(GetAutoCorrectDescription(iSelectedFieldToAnalyze, iSelectedOperator, sSelectedSearchCriteria)).Tag = oDataRow
                     End If
                 Next
             End If
@@ -66,8 +68,8 @@ Public Class ConfigAutoHangup
                     SelectedOperator = frmAddEditAutoHangup.SelectedOperator
                     SelectedSearchCriteria = frmAddEditAutoHangup.SelectedSearchCriteria
 
-                    ' The row is appended to the table and the item to the list, so both end at
-                    ' the same position.
+                    ' The row is appended to the table and the item to the list, which keeps the
+                    ' row in its Tag.
                     oNewDataRow = dsAutoHangup.Tables(0).NewRow
                     If Not oNewDataRow Is Nothing Then
                         oNewDataRow.Item("SelectedFieldToAnalyze") = SelectedFieldToAnalyze
@@ -79,6 +81,7 @@ Public Class ConfigAutoHangup
 
                     oNewListViewItem = ListView1.Items.Add(GetAutoCorrectDescription(SelectedFieldToAnalyze, SelectedOperator, SelectedSearchCriteria))
                     If Not oNewListViewItem Is Nothing Then
+                        oNewListViewItem.Tag = oNewDataRow
                         ' Only the new rule stays selected, so Edit and Delete act on it.
                         ListView1.SelectedItems.Clear()
                         oNewListViewItem.Selected = True
@@ -121,9 +124,8 @@ Public Class ConfigAutoHangup
                 AndAlso dsAutoHangup.Tables.Count > 0 _
                 AndAlso Not dsAutoHangup.Tables(0) Is Nothing _
                 AndAlso dsAutoHangup.Tables(0).Rows.Count >= ListView1.SelectedItems.Item(0).Index Then
-                ' The selected item's index is used as the row index, so list items must stay in
-                ' the same order as the table rows.
-                Dim oODR As Data.DataRow = dsAutoHangup.Tables(0).Rows(ListView1.SelectedItems.Item(0).Index)
+                ' The selected item carries its row in Tag.
+                Dim oODR As Data.DataRow = CType(ListView1.SelectedItems.Item(0).Tag, DataRow)
                 frmAddEditAutoHangup = New AddEditAutoHangup
                 If Not frmAddEditAutoHangup Is Nothing Then
                     ' A null column leaves the dialog's own default for that value.
@@ -167,13 +169,14 @@ Public Class ConfigAutoHangup
 
     ''' <summary>
     ''' Selected items are visited from the last to the first, so removing one does not shift the
-    ''' indices of those still to be removed.
+    ''' indices of those still to be removed. Each item's row leaves the table at once, so the rules
+    ''' that run on a call never meet a deleted row.
     ''' </summary>
     Private Sub tbDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbDelete.Click
         Try
             For n As Integer = ListView1.SelectedItems.Count - 1 To 0 Step -1
                 Dim iIndex As Integer = ListView1.SelectedItems.Item(n).Index
-                dsAutoHangup.Tables(0).Rows(iIndex).Delete()
+                dsAutoHangup.Tables(0).Rows.Remove(CType(ListView1.Items.Item(iIndex).Tag, DataRow))
                 ListView1.Items.Item(iIndex).Remove()
             Next
             IsDirty = True

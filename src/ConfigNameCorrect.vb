@@ -60,9 +60,9 @@ Public Class ConfigNameCorrect
                         sValue = CStr(dr("SelectedOutputValue"))
 
                     End If
-                    'Add the items only if the field items are populated
+                    'Add the items only if the field items are populated; each item keeps its row
                     If Not iFieldToAnalyze = -1 And Not iOperator = -1 And Not iFieldToChange = -1 Then
-                        Me.ListView1.Items.Add(GetAutoCorrectDescription(iFieldToAnalyze, iOperator, sSearchCriteria, iFieldToChange, sValue))
+                        Me.ListView1.Items.Add(GetAutoCorrectDescription(iFieldToAnalyze, iOperator, sSearchCriteria, iFieldToChange, sValue)).Tag = dr
                     End If
                 Next
             End If
@@ -102,6 +102,7 @@ Public Class ConfigNameCorrect
                     'Add this record to the listview
                     lvi = Me.ListView1.Items.Add(GetAutoCorrectDescription(SelectedFieldToAnalyze, SelectedOperator, SelectedSearchCriteria, SelectedFieldToChange, SelectedOutputValue))
                     If lvi IsNot Nothing Then
+                        lvi.Tag = dr
                         'Select the new item
                         Me.ListView1.SelectedItems.Clear()
                         lvi.Selected = True
@@ -145,8 +146,8 @@ Public Class ConfigNameCorrect
             ' in the Catch without opening the dialog.
             If dsAutoCorrect IsNot Nothing AndAlso dsAutoCorrect.Tables.Count > 0 AndAlso dsAutoCorrect.Tables(0) IsNot Nothing _
                 AndAlso dsAutoCorrect.Tables(0).Rows.Count >= Me.ListView1.SelectedItems(0).Index Then
-                'Get the row from the original dataset
-                dr = dsAutoCorrect.Tables(0).Rows(Me.ListView1.SelectedItems(0).Index)
+                'Get the row that the item keeps
+                dr = CType(Me.ListView1.SelectedItems(0).Tag, DataRow)
                 f = New AddEditAutoCorrect
                 If f IsNot Nothing Then
                     'Populate the items
@@ -213,12 +214,12 @@ Public Class ConfigNameCorrect
             'Delete the selected item only if one or more is selected
             Dim i, iIndex As Integer
             ' Walk the selection from last to first so removing a higher index never shifts the
-            ' lower indices still to be deleted. The list item index is used as the table row
-            ' index, so both must stay in the same order.
+            ' lower indices still to be deleted. Each item's row leaves the table at once, so
+            ' HandleAutoCorrect never meets a deleted row.
             For i = Me.ListView1.SelectedItems.Count - 1 To 0 Step -1
                 iIndex = Me.ListView1.SelectedItems(i).Index
                 'Delete the index item
-                dsAutoCorrect.Tables(0).Rows(iIndex).Delete()
+                dsAutoCorrect.Tables(0).Rows.Remove(CType(Me.ListView1.Items(iIndex).Tag, DataRow))
                 Me.ListView1.Items(iIndex).Remove()
             Next i
             ' Marked dirty even if nothing was selected, which only causes an extra save on close.

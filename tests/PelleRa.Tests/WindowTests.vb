@@ -119,4 +119,100 @@ Public Class WindowTests
         WaitFor(Function() f.lblStatusInfo.Text = "Monitoring calls")
         Assert.Equal(19200, f.SerialPort1.BaudRate)
     End Sub
+
+    ''' <summary>
+    ''' Opens a rule dialog on the window's thread, deletes its first rule, then presses Edit on the
+    ''' next one, and returns the edit dialog.
+    ''' </summary>
+    Private Function EditAfterDelete(Of TDialog As {Form, New}, TEdit As Form)(ByVal f As frmMain, ByRef Dialog As TDialog, ByVal List As Func(Of TDialog, ListView), ByVal Delete As Func(Of TDialog, ToolStripButton), ByVal Edit As Func(Of TDialog, ToolStripButton)) As TEdit
+        Dim Opened As TDialog = Nothing
+        f.Invoke(New MethodInvoker(Sub()
+                                       Opened = New TDialog
+                                       Opened.Show()
+                                       List(Opened).Items(0).Selected = True
+                                       Delete(Opened).PerformClick()
+                                       List(Opened).Items(0).Selected = True
+                                   End Sub))
+        Dialog = Opened
+        f.BeginInvoke(New MethodInvoker(AddressOf Edit(Opened).PerformClick))
+        Dim Shown As TEdit = OpenForm(Of TEdit)()
+        WaitFor(Function() Shown.Visible)
+        Return Shown
+    End Function
+
+    ''' <summary>One column of the rules as their file holds them.</summary>
+    Private Function SavedRules(ByVal FileName As String, ByVal Column As String) As String()
+        Dim Rules As New DataSet
+        Rules.ReadXml(FileName)
+        Return Rules.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(Column))).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The rules are loaded as at start, with one that lacks a field and is not listed. After the
+    ''' first is deleted, Edit on the next one opens that rule and saves over it alone.
+    ''' </summary>
+    <Fact>
+    Public Sub HangupDialogEditsTheRuleItListsAfterADelete()
+        Dim f As frmMain = UseHost()
+        Dim Saved As DataSet = dsAutoHangup
+        NewFolder()
+        dsAutoHangup = New DataSet
+        Try
+            InitializeAutoHangup()
+            For Each Criteria As String In New String() {"FIRST", "SKIPPED", "THIRD", "FOURTH"}
+                dsAutoHangup.Tables(0).Rows.Add("0", If(Criteria = "SKIPPED", Nothing, "6"), Criteria)
+            Next
+            SaveAutoHangupConfiguration()
+            dsAutoHangup = New DataSet
+            InitializeAutoHangup()
+
+            Dim Dialog As ConfigAutoHangup = Nothing
+            Dim Edit As AddEditAutoHangup = EditAfterDelete(Of ConfigAutoHangup, AddEditAutoHangup)(f, Dialog, Function(d) d.ListView1, Function(d) d.tbDelete, Function(d) d.tbEdit)
+            Assert.Equal("THIRD", Edit.txtSearchCriteria.Text)
+            Edit.Invoke(New MethodInvoker(Sub()
+                                              Edit.txtSearchCriteria.Text = "CHANGED"
+                                              Edit.cmdOK.PerformClick()
+                                          End Sub))
+            WaitFor(Function() Edit.IsDisposed)
+            CloseForm(Dialog)
+
+            WaitFor(Function() File.ReadAllText("AutoDisconnectConfig.xml").Contains("CHANGED"))
+            Assert.Equal(New String() {"SKIPPED", "CHANGED", "FOURTH"}, SavedRules("AutoDisconnectConfig.xml", "SelectedSearchCriteria"))
+        Finally
+            dsAutoHangup = Saved
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CorrectionDialogEditsTheRuleItListsAfterADelete()
+        Dim f As frmMain = UseHost()
+        Dim Saved As DataSet = dsAutoCorrect
+        NewFolder()
+        dsAutoCorrect = New DataSet
+        Try
+            InitializeAutoCorrect()
+            For Each Criteria As String In New String() {"FIRST", "SKIPPED", "THIRD", "FOURTH"}
+                dsAutoCorrect.Tables(0).Rows.Add("0", "6", Criteria, If(Criteria = "SKIPPED", Nothing, "0"), "NEW " & Criteria)
+            Next
+            SaveAutoCorrectConfiguration()
+            dsAutoCorrect = New DataSet
+            InitializeAutoCorrect()
+
+            Dim Dialog As ConfigNameCorrect = Nothing
+            Dim Edit As AddEditAutoCorrect = EditAfterDelete(Of ConfigNameCorrect, AddEditAutoCorrect)(f, Dialog, Function(d) d.ListView1, Function(d) d.tbDelete, Function(d) d.tbEdit)
+            Assert.Equal("THIRD", Edit.txtSearchCriteria.Text)
+            Edit.Invoke(New MethodInvoker(Sub()
+                                              Edit.txtOutputValue.Text = "CHANGED"
+                                              Edit.cmdOK.PerformClick()
+                                          End Sub))
+            WaitFor(Function() Edit.IsDisposed)
+            CloseForm(Dialog)
+
+            WaitFor(Function() File.ReadAllText("AutoCallCorrections.xml").Contains("CHANGED"))
+            Assert.Equal(New String() {"NEW SKIPPED", "CHANGED", "NEW FOURTH"}, SavedRules("AutoCallCorrections.xml", "SelectedOutputValue"))
+        Finally
+            dsAutoCorrect = Saved
+        End Try
+    End Sub
+
 End Class
