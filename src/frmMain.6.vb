@@ -254,7 +254,7 @@ Partial Public Class frmMain
                 Else
                     ' The captions are built from the clicked row. The rule handlers read
                     ' SelectedItems(0) instead, which is why rule creation is enabled only with
-                    ' exactly one selected row.
+                    ' exactly one selected row, and turned off again for any other selection.
                     If lvwRecentCalls.SelectedItems.Count = 1 Then
                         LimitHowOftenNUMBERCanCallToolStripMenuItem.Text = "Limit how often " & lvi.Item.SubItems(2).Text.ToUpper & " can call"
                         LimitHowOftenNAMECanCallToolStripMenuItem.Text = "Limit how often " & lvi.Item.SubItems(1).Text.ToUpper & " can call"
@@ -263,6 +263,8 @@ Partial Public Class frmMain
                         HangUpOnCallersNumberToolStripMenuItem.Text = "Hang up on " & lvi.Item.SubItems(2).Text.ToUpper
                         HangUpOnCallersNameToolStripMenuItem.Text = "Hang up on " & lvi.Item.SubItems(1).Text.ToUpper
                         mnuCreateCallingRule.Enabled = True
+                    Else
+                        mnuCreateCallingRule.Enabled = False
                     End If
                 End If
             Else

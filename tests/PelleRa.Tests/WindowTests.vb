@@ -215,4 +215,37 @@ Public Class WindowTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub RuleMenuNeedsOneSelectedCall()
+        Dim f As frmMain = UseHost()
+        Dim RightClickFirstCall As Func(Of Integer, Boolean) = Function(Selected)
+                                                                   f.Invoke(New MethodInvoker(Sub()
+                                                                                                  For i As Integer = 0 To 1
+                                                                                                      f.lvwRecentCalls.Items(i).Selected = i < Selected
+                                                                                                  Next
+                                                                                                  Dim At As Rectangle = f.lvwRecentCalls.Items(0).Bounds
+                                                                                                  Raise(f.lvwRecentCalls, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, At.X + 5, At.Y + At.Height \ 2, 0))
+                                                                                                  f.ctxmnuRecentCalls.Close()
+                                                                                              End Sub))
+                                                                   Return f.mnuCreateCallingRule.Enabled
+                                                               End Function
+        f.Invoke(New MethodInvoker(AddressOf f.mnuViewRecentCalls.PerformClick))
+        WaitFor(Function() f.picRecentCalls.Top = 0)
+        f.Invoke(New MethodInvoker(Sub()
+                                       f.lvwRecentCalls.Items.Insert(0, "").SubItems.AddRange(New String() {"SECOND CALLER", "555-0002"})
+                                       f.lvwRecentCalls.Items.Insert(0, "").SubItems.AddRange(New String() {"FIRST CALLER", "555-0001"})
+                                   End Sub))
+        Try
+            Assert.True(RightClickFirstCall(1))
+            Assert.Equal("Hang up on FIRST CALLER", f.HangUpOnCallersNameToolStripMenuItem.Text)
+            Assert.False(RightClickFirstCall(2))
+        Finally
+            f.Invoke(New MethodInvoker(Sub()
+                                           f.lvwRecentCalls.Items.RemoveAt(0)
+                                           f.lvwRecentCalls.Items.RemoveAt(0)
+                                           f.mnuViewRecentCalls.PerformClick()
+                                       End Sub))
+            WaitFor(Function() f.picRecentCalls.Top = -318)
+        End Try
+    End Sub
 End Class
