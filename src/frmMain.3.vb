@@ -77,15 +77,16 @@ Partial Public Class frmMain
             NumberPosEnd = CallerIDData.Length + 1
         End If
 
-        Dim CallDate As String
-        Dim CallTime As String
-        Dim CallName As String
-        Dim CallNumber As String
+        ' A field that the record lacks stays empty.
+        Dim CallDate As String = ""
+        Dim CallTime As String = ""
+        Dim CallName As String = ""
+        Dim CallNumber As String = ""
 
-        CallDate = Mid(CallerIDData, DatePosStart + 5, DatePosEnd - DatePosStart - 5)
-        CallTime = Mid(CallerIDData, TimePosStart + 5, TimePosEnd - TimePosStart - 5)
-        CallName = Mid(CallerIDData, NamePosStart + 5, NamePosEnd - NamePosStart - 5)
-        CallNumber = Mid(CallerIDData, NumberPosStart + 5, NumberPosEnd - NumberPosStart - 5)
+        If DatePosStart > 0 Then CallDate = Mid(CallerIDData, DatePosStart + 5, DatePosEnd - DatePosStart - 5)
+        If TimePosStart > 0 Then CallTime = Mid(CallerIDData, TimePosStart + 5, TimePosEnd - TimePosStart - 5)
+        If NamePosStart > 0 Then CallName = Mid(CallerIDData, NamePosStart + 5, NamePosEnd - NamePosStart - 5)
+        If NumberPosStart > 0 Then CallNumber = Mid(CallerIDData, NumberPosStart + 5, NumberPosEnd - NumberPosStart - 5)
 
 
         CallDate = CallDate.Replace(vbCr, "")

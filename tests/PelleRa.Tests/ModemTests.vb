@@ -147,4 +147,14 @@ Public Class ModemTests
             f.Invoke(New MethodInvoker(Sub() f.mnuDND.Checked = False))
         End Try
     End Sub
+
+    <Fact>
+    Public Sub RecordWithoutDateAndTimeIsLoggedAtArrival()
+        UseHost()
+        SendToHost("RING" & vbCrLf & "NMBR=5551230009" & vbCrLf & "NAME=NO DATE" & vbCrLf)
+
+        WaitFor(Function() LoggedCalls("CallHistory.xml", "NO DATE").Length = 1)
+        Assert.Equal("(555) 123-0009", LoggedCalls("CallHistory.xml", "NO DATE")(0)("CallerPhoneNumber"))
+    End Sub
+
 End Class
