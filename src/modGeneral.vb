@@ -424,7 +424,12 @@ Module modGeneral
             ' directory.
             dsHistoryCalls.ReadXml("CallHistory.xml", XmlReadMode.Auto)
         Catch ex As Exception
-            'IGNORE ANY ERRORS HERE
+            ' A log that is there but cannot be read is kept under another name, since the next
+            ' call writes a new CallHistory.xml.
+            Try
+                If File.Exists("CallHistory.xml") Then File.Copy("CallHistory.xml", "CallHistory.unreadable.xml", True)
+            Catch
+            End Try
         End Try
         ' Columns are built only when no table was loaded. A loaded file must already carry every
         ' column that UpdateHistoryCallLog writes.

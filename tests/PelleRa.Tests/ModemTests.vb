@@ -157,4 +157,21 @@ Public Class ModemTests
         Assert.Equal("(555) 123-0009", LoggedCalls("CallHistory.xml", "NO DATE")(0)("CallerPhoneNumber"))
     End Sub
 
+    <Fact>
+    Public Sub UnreadableHistoryIsKeptBesideTheNewLog()
+        UseHost()
+        Dim Saved As DataSet = dsHistoryCalls
+        NewFolder()
+        File.WriteAllText("CallHistory.xml", "<History><Call_History><CallerName>OLD CALLER</CallerName>")
+        dsHistoryCalls = New DataSet
+        Try
+            InitializeHistoryCalls()
+            UpdateHistoryCallLog(New PhoneCallInfo With {.CallerName = "NEW CALLER", .CallerPhoneNumber = "555-1234", .CallDateTime = "12/15/2026 9:30:00 AM"})
+        Finally
+            dsHistoryCalls = Saved
+        End Try
+
+        Assert.Single(LoggedCalls("CallHistory.xml", "NEW CALLER"))
+        Assert.Contains("OLD CALLER", File.ReadAllText("CallHistory.unreadable.xml"))
+    End Sub
 End Class
