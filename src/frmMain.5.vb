@@ -74,8 +74,10 @@ Partial Public Class frmMain
 			'Store the Response object output stream in a local variable
 			ReadStream = Response.GetResponseStream
 			
-			' Any error inside the read loop is swallowed here without a reconnect, and execution
-			' falls through to the final cleanup at the end of the method.
+			' Only a cancelled login, which leaves Buffer Nothing, is swallowed here and falls
+			' through to the final cleanup at the end of the method. Any other error in the read
+			' loop, such as a stream the host closed or a read that timed out, goes on to the
+			' handlers below, which reconnect or ask.
 			Try 'SAFE BUFFER READ TRAP
 				
 				'If we can read from this output stream, then begin this mess here
@@ -224,7 +226,7 @@ Partial Public Class frmMain
 					
 				End If
 				
-			Catch 'HANDLE WHERE SOME MAJOR NETWORK ERROR OCCURS HERE RIGHT IN THE MIDDLE OF RUNNING
+			Catch When Buffer Is Nothing 'THE USER CANCELLED THE LOGIN
 				
 			End Try 'SAFE BUFFER READ TRAP
 			
@@ -305,8 +307,9 @@ Partial Public Class frmMain
 					ConnectToHost(LastValidClientUserName, LastValidClientPassword)
 					Exit Sub
 					
-				' An aborted request is ignored here and only gets the final cleanup below.
-				Case "THE REQUEST WAS ABORTED: THE REQUEST WAS CANCELED."
+				' An aborted request is ignored here and only gets the final cleanup below. Under
+				' Mono an abort during a read is worded the second way.
+				Case "THE REQUEST WAS ABORTED: THE REQUEST WAS CANCELED.", "THE REQUEST WAS CANCELED"
 					
 				Case Else
 					
@@ -344,8 +347,8 @@ Partial Public Class frmMain
 			End Select
 		End Try
 		
-		' Final cleanup for the paths that do not exit early: a cancelled login, a No answer, an
-		' aborted request, and errors swallowed by the inner Catch.
+		' Final cleanup for the paths that do not exit early: a cancelled login, a No answer and an
+		' aborted request.
 		Try : Buffer.Close() : Catch : End Try
 		Try : Buffer.Dispose() : Catch : End Try
 		Try : Buffer = Nothing : Catch : End Try

@@ -112,4 +112,37 @@ Public Class RemoteTests
 
         Assert.Equal(Logged, dsHistoryCalls.Tables(0).Rows.Count)
     End Sub
+
+    ''' <summary>The host's side of each viewer connection that is open now.</summary>
+    Private Function HostSideSockets(ByVal f As frmMain) As Socket()
+        Dim Clients() As frmMain.StateObject = CType(GetType(frmMain).GetField("arryClientSockets", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), frmMain.StateObject())
+        If Clients Is Nothing Then Return New Socket() {}
+        Return Clients.Where(Function(c) c IsNot Nothing AndAlso c.workSocket IsNot Nothing AndAlso c.workSocket.Connected).Select(Function(c) c.workSocket).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ViewerWhoseConnectionDropsConnectsAgain()
+        Dim f As frmMain = UseHost()
+        Dim Before() As Socket = HostSideSockets(f)
+        NewFolder()
+        SaveSettings(Sub(s)
+                         s.chkActAsClient.Checked = True
+                         s.txtRemoteHost.Text = "localhost"
+                     End Sub)
+        Dim Viewer As frmMain = StartForm()
+        Try
+            WaitFor(Function() Viewer.lblStatusInfo.Text = "Monitoring remote calls")
+            Dim Dropped As Socket = HostSideSockets(f).Except(Before).Single()
+            Dropped.Shutdown(SocketShutdown.Both)
+            Dropped.Close()
+
+            WaitFor(Function() HostSideSockets(f).Except(Before).Except(New Socket() {Dropped}).Count() = 1)
+            WaitFor(Function() Viewer.lblStatusInfo.Text = "Monitoring remote calls")
+            SendToHost(CallerRecord("DROPPED VIEWER", "5551230012"))
+            WaitFor(Function() dsHistoryCalls.Tables(0).Select("CallerName = 'DROPPED VIEWER'").Length = 2)
+        Finally
+            Viewer.Invoke(New MethodInvoker(Sub() CallPrivate(Viewer, "DoStopWaitForCalls", "")))
+            Viewer.Invoke(New MethodInvoker(AddressOf Viewer.Dispose))
+        End Try
+    End Sub
 End Class
