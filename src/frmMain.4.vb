@@ -39,6 +39,8 @@ Partial Public Class frmMain
                 If InStr(strData, vbCrLf & vbCrLf) > 0 Then
 
                     strData = strData.Substring(strData.IndexOf(vbCrLf & vbCrLf) + 4)
+                    ' The request is handled once; later packets start a new one.
+                    clientState.sb.Length = 0
 
                     If gRemoteUserName <> "" Or gRemotePassword <> "" Then
 
@@ -88,11 +90,13 @@ Partial Public Class frmMain
 
                 End If
 
-                ''Loop for next packet of data
+                ''Loop for next packet of data, unless the client was cut off above
 
-                clientSocket.BeginReceive(clientState.buffer, 0, clientState.buffer.Length, _
-                                SocketFlags.None, AddressOf ServerSocket_Receive, _
-                                clientState)
+                If Not clientSocket Is Nothing Then
+                    clientSocket.BeginReceive(clientState.buffer, 0, clientState.buffer.Length, _
+                                    SocketFlags.None, AddressOf ServerSocket_Receive, _
+                                    clientState)
+                End If
 
             Else
                 '' End of Session
@@ -100,6 +104,8 @@ Partial Public Class frmMain
             End If
 
         Catch exError As Exception
+            ' A connection the client reset ends the session as a closed one does.
+            ServerSocket_Close(IAR)
         End Try
     End Sub
 
