@@ -38,6 +38,8 @@ Public Class AddEditAutoCorrect
                         Else
                             MsgBox("One or more fields are incomplete.", MsgBoxStyle.Exclamation)
                         End If
+                    Else
+                        MsgBox("One or more fields are incomplete.", MsgBoxStyle.Exclamation)
                     End If
                 Else
                     MsgBox("One or more fields are incomplete.", MsgBoxStyle.Exclamation)

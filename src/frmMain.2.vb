@@ -19,8 +19,8 @@ Partial Public Class frmMain
         ' Perform these functions if the mouse is clicked on the row
         ' This is used to baypass when someone prematurely moves to the next screen
         ' before the timer fires to autohide this toolbar.
-        Dim X As Integer = Cursor.Position.X
-        Dim Y As Integer = Cursor.Position.Y
+        Dim X As Integer = Me.PointToClient(Cursor.Position).X
+        Dim Y As Integer = Me.PointToClient(Cursor.Position).Y
 
         If X < 16 Then ShowStatus()
     End Sub

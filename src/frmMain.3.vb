@@ -454,6 +454,7 @@ Partial Public Class frmMain
         Else
             ToolTip1.SetToolTip(lblDND, "")
             tmrFlashDND.Enabled = False
+            lblDND.Text = ""
         End If
     End Sub
 
@@ -591,6 +592,7 @@ Partial Public Class frmMain
             rkSettings.SetValue("YPosition", Me.Top)
             rkSettings.Close()
             rkSettings = Nothing
+            rkSoftware.Close()
         Catch ex As Exception
 
         End Try

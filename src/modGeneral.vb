@@ -100,9 +100,9 @@ Module modGeneral
                     .PortName = gConfig_ComPort
                     .BaudRate = gConfig_PortSpeed
                     .DataBits = gConfig_DataBits
-                    ' Only these exact spellings match here. LoadConfiguredSettings accepts any
-                    ' casing, and other casings fall through to Parity.None.
-                    Select Case gConfig_Parity
+                    ' LoadConfiguredSettings accepts any casing, so the name is matched as
+                    ' "Even", whatever its casing.
+                    Select Case StrConv(gConfig_Parity, VbStrConv.ProperCase)
                         Case "Even"
                             .Parity = Parity.Even
                         Case "Odd"
