@@ -47,14 +47,19 @@ Public Class RemoteTests
 
     <Fact>
     Public Sub ViewerThatSavesItsSettingsLogsTheNextCallOnce()
-        UseHost()
+        Dim f As frmMain = UseHost()
         NewFolder()
         SaveSettings(Sub(s)
                          s.chkActAsClient.Checked = True
                          s.txtRemoteHost.Text = "localhost"
                      End Sub)
-        ' The viewer runs in this process beside the host, so both log into the same DataSet.
-        Dim Viewer As frmMain = StartForm()
+        ' The viewer runs in this process beside the host, on the host's window thread, so both
+        ' log into the same DataSet and Mono has one thread with windows.
+        Dim Viewer As frmMain = Nothing
+        f.Invoke(New MethodInvoker(Sub()
+                                       Viewer = New frmMain
+                                       Viewer.Show()
+                                   End Sub))
         Try
             WaitFor(Function() Viewer.lblStatusInfo.Text = "Monitoring remote calls")
             Viewer.BeginInvoke(New MethodInvoker(Sub() CallPrivate(Viewer, "mnuToolsSettings_Click", Viewer, EventArgs.Empty)))
@@ -124,25 +129,28 @@ Public Class RemoteTests
     Public Sub ViewerWhoseConnectionDropsConnectsAgain()
         Dim f As frmMain = UseHost()
         Dim Before() As Socket = HostSideSockets(f)
-        NewFolder()
+        Dim ViewerFolder As String = NewFolder()
         SaveSettings(Sub(s)
                          s.chkActAsClient.Checked = True
                          s.txtRemoteHost.Text = "localhost"
                      End Sub)
-        Dim Viewer As frmMain = StartForm()
+        UseHost()
+        Dim Viewer As Process = Process.Start(New ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PelleRa.exe")) With {.WorkingDirectory = ViewerFolder, .UseShellExecute = False})
         Try
-            WaitFor(Function() Viewer.lblStatusInfo.Text = "Monitoring remote calls")
+            ' A call that reaches the viewer shows that it is reading the host's stream.
+            WaitFor(Function() HostSideSockets(f).Except(Before).Count() = 1)
+            SendToHost(CallerRecord("BEFORE DROP", "5551230011"))
+            WaitFor(Function() LoggedCalls(Path.Combine(ViewerFolder, "CallHistory.xml"), "BEFORE DROP").Length = 1)
             Dim Dropped As Socket = HostSideSockets(f).Except(Before).Single()
             Dropped.Shutdown(SocketShutdown.Both)
             Dropped.Close()
 
             WaitFor(Function() HostSideSockets(f).Except(Before).Except(New Socket() {Dropped}).Count() = 1)
-            WaitFor(Function() Viewer.lblStatusInfo.Text = "Monitoring remote calls")
+            UseHost()
             SendToHost(CallerRecord("DROPPED VIEWER", "5551230012"))
-            WaitFor(Function() dsHistoryCalls.Tables(0).Select("CallerName = 'DROPPED VIEWER'").Length = 2)
+            WaitFor(Function() LoggedCalls(Path.Combine(ViewerFolder, "CallHistory.xml"), "DROPPED VIEWER").Length = 1)
         Finally
-            Viewer.Invoke(New MethodInvoker(Sub() CallPrivate(Viewer, "DoStopWaitForCalls", "")))
-            Viewer.Invoke(New MethodInvoker(AddressOf Viewer.Dispose))
+            Viewer.Kill()
         End Try
     End Sub
 End Class
