@@ -24,16 +24,22 @@ Public Class RemoteTests
         Return Received
     End Function
 
-    <Fact>
-    Public Sub ViewerWithoutCredentialsLogsTheHostsCalls()
-        Dim f As frmMain = UseHost()
-        Dim ViewerFolder As String = NewFolder()
+    ''' <summary>Starts PelleRa as a client of the host in a new folder of its own.</summary>
+    Private Function StartViewer(ByRef ViewerFolder As String) As Process
+        ViewerFolder = NewFolder()
         SaveSettings(Sub(s)
                          s.chkActAsClient.Checked = True
                          s.txtRemoteHost.Text = "localhost"
                      End Sub)
         UseHost()
-        Dim Viewer As Process = Process.Start(New ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PelleRa.exe")) With {.WorkingDirectory = ViewerFolder, .UseShellExecute = False})
+        Return Process.Start(New ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PelleRa.exe")) With {.WorkingDirectory = ViewerFolder, .UseShellExecute = False})
+    End Function
+
+    <Fact>
+    Public Sub ViewerWithoutCredentialsLogsTheHostsCalls()
+        Dim f As frmMain = UseHost()
+        Dim ViewerFolder As String = ""
+        Dim Viewer As Process = StartViewer(ViewerFolder)
         Try
             WaitFor(Function() f.lblNumRemoteConnections.Text = "1 remote user")
             SendToHost(CallerRecord("REMOTE CALLER", "5551230006"))
@@ -129,13 +135,8 @@ Public Class RemoteTests
     Public Sub ViewerWhoseConnectionDropsConnectsAgain()
         Dim f As frmMain = UseHost()
         Dim Before() As Socket = HostSideSockets(f)
-        Dim ViewerFolder As String = NewFolder()
-        SaveSettings(Sub(s)
-                         s.chkActAsClient.Checked = True
-                         s.txtRemoteHost.Text = "localhost"
-                     End Sub)
-        UseHost()
-        Dim Viewer As Process = Process.Start(New ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PelleRa.exe")) With {.WorkingDirectory = ViewerFolder, .UseShellExecute = False})
+        Dim ViewerFolder As String = ""
+        Dim Viewer As Process = StartViewer(ViewerFolder)
         Try
             ' A call that reaches the viewer shows that it is reading the host's stream.
             WaitFor(Function() HostSideSockets(f).Except(Before).Count() = 1)
