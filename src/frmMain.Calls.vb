@@ -7,13 +7,13 @@ Partial Public Class frmMain
 
     Private Sub ProcessCallerIDData(ByVal CallerIDData As String)
 
-        Dim Minutes As String = ""
-        Dim Hours As String
-        Dim Min As String
-        Dim Hrs As String
-        Hours = ""
-        Hrs = ""
-        Min = ""
+        Dim CallHour As String = ""
+        Dim CallMinute As String
+        Dim CallMonth As String
+        Dim CallDay As String
+        CallMinute = ""
+        CallDay = ""
+        CallMonth = ""
 
         CallerIDData = CallerIDData.ToUpper
         'Returns :
@@ -157,23 +157,23 @@ Partial Public Class frmMain
 
         'Get the values needed to try to derive the time of the call
         Try
-            ' Hrs takes the last two characters of the date and Min takes the rest, so "0822"
-            ' gives Hrs "22" and Min "08". A date shorter than two characters makes Mid throw. The
-            ' Catch then leaves the parts empty, and the call falls back to Now.
-            Hrs = Mid(CallDate, Len(CallDate) - 1)
-            Min = Mid(CallDate, 1, 4 - Len(Hrs))
+            ' The day is the last two characters of the date and the month the rest, so "0822"
+            ' gives day "22" and month "08". A date shorter than two characters makes Mid throw.
+            ' The Catch then leaves the parts empty, and the call falls back to Now.
+            CallDay = Mid(CallDate, Len(CallDate) - 1)
+            CallMonth = Mid(CallDate, 1, 4 - Len(CallDay))
 
-            ' The time is split the same way: "0245" gives Hours "45" and Minutes "02".
-            Hours = Mid(CallTime, Len(CallTime) - 1)
-            Minutes = Mid(CallTime, 1, 4 - Len(Hours))
+            ' The time is split the same way: "0245" gives minute "45" and hour "02".
+            CallMinute = Mid(CallTime, Len(CallTime) - 1)
+            CallHour = Mid(CallTime, 1, 4 - Len(CallMinute))
         Catch ex As Exception
 
         End Try
         ' The caller data carries no year, so the current year is inserted. DATE 0822 and TIME
         ' 0245 build "08/22/<current year> 02:45". IsDate reads this with the current culture, and
         ' anything it rejects falls back to Now.
-        If IsDate(Min & "/" & Hrs & "/" & Year(Now()) & " " & Minutes & ":" & Hours) Then
-            HandlePhoneCall(Min & "/" & Hrs & "/" & Year(Now()) & " " & Minutes & ":" & Hours, CallName, CallNumber)
+        If IsDate(CallMonth & "/" & CallDay & "/" & Year(Now()) & " " & CallHour & ":" & CallMinute) Then
+            HandlePhoneCall(CallMonth & "/" & CallDay & "/" & Year(Now()) & " " & CallHour & ":" & CallMinute, CallName, CallNumber)
         Else
             HandlePhoneCall(Now(), CallName, CallNumber)
         End If
