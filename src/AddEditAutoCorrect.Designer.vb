@@ -24,7 +24,7 @@ Protected Overrides Sub Dispose(ByVal disposing As Boolean)
 Private Sub InitializeComponent()
         Me.Label1 = New System.Windows.Forms.Label
         Me.cmbFieldToAnalyze = New System.Windows.Forms.ComboBox
-        Me.cmdOperator = New System.Windows.Forms.ComboBox
+        Me.cmbOperator = New System.Windows.Forms.ComboBox
         Me.txtSearchCriteria = New System.Windows.Forms.TextBox
         Me.Label3 = New System.Windows.Forms.Label
         Me.txtOutputValue = New System.Windows.Forms.TextBox
@@ -57,15 +57,15 @@ Private Sub InitializeComponent()
         Me.cmbFieldToAnalyze.Size = New System.Drawing.Size(97, 21)
         Me.cmbFieldToAnalyze.TabIndex = 1
         '
-        'cmdOperator
+        'cmbOperator
         '
-        Me.cmdOperator.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmdOperator.FormattingEnabled = True
-        Me.cmdOperator.Items.AddRange(New Object() {"begins with", "does not begin with", "contains", "does not contain", "ends with", "does not end with", "equals", "does not equal"})
-        Me.cmdOperator.Location = New System.Drawing.Point(42, 53)
-        Me.cmdOperator.Name = "cmdOperator"
-        Me.cmdOperator.Size = New System.Drawing.Size(137, 21)
-        Me.cmdOperator.TabIndex = 3
+        Me.cmbOperator.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbOperator.FormattingEnabled = True
+        Me.cmbOperator.Items.AddRange(New Object() {"begins with", "does not begin with", "contains", "does not contain", "ends with", "does not end with", "equals", "does not equal"})
+        Me.cmbOperator.Location = New System.Drawing.Point(42, 53)
+        Me.cmbOperator.Name = "cmbOperator"
+        Me.cmbOperator.Size = New System.Drawing.Size(137, 21)
+        Me.cmbOperator.TabIndex = 3
         '
         'txtSearchCriteria
         '
@@ -135,7 +135,7 @@ Private Sub InitializeComponent()
         Me.GroupBox1.Controls.Add(Me.Label5)
         Me.GroupBox1.Controls.Add(Me.cmbFieldToAnalyze)
         Me.GroupBox1.Controls.Add(Me.Label2)
-        Me.GroupBox1.Controls.Add(Me.cmdOperator)
+        Me.GroupBox1.Controls.Add(Me.cmbOperator)
         Me.GroupBox1.Controls.Add(Me.cmbFieldToChange)
         Me.GroupBox1.Controls.Add(Me.Label3)
         Me.GroupBox1.Controls.Add(Me.txtOutputValue)
@@ -185,7 +185,7 @@ Private Sub InitializeComponent()
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cmbFieldToAnalyze As System.Windows.Forms.ComboBox
-    Friend WithEvents cmdOperator As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbOperator As System.Windows.Forms.ComboBox
     Friend WithEvents txtSearchCriteria As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents txtOutputValue As System.Windows.Forms.TextBox

@@ -23,12 +23,12 @@ Public Class AddEditAutoCorrect
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         If cmbFieldToAnalyze.SelectedIndex > -1 Then
-            If cmdOperator.SelectedIndex > -1 Then
+            If cmbOperator.SelectedIndex > -1 Then
                 If txtSearchCriteria.Text.Trim().Length > 0 Then
                     If cmbFieldToChange.SelectedIndex > -1 Then
                         If txtOutputValue.Text.Trim().Length > 0 Then
                             SelectedFieldToAnalyze = cmbFieldToAnalyze.SelectedIndex
-                            SelectedOperator = cmdOperator.SelectedIndex
+                            SelectedOperator = cmbOperator.SelectedIndex
                             ' Both texts are stored trimmed.
                             SelectedSearchCriteria = txtSearchCriteria.Text.Trim()
                             SelectedFieldToChange = cmbFieldToChange.SelectedIndex
@@ -61,7 +61,7 @@ Public Class AddEditAutoCorrect
             Catch ex As Exception
             End Try
             Try
-                cmdOperator.SelectedIndex = SelectedOperator
+                cmbOperator.SelectedIndex = SelectedOperator
             Catch ex As Exception
             End Try
             Try

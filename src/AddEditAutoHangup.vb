@@ -19,9 +19,9 @@ Public Class AddEditAutoHangup
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
-        If cmbFieldToAnalyze.SelectedIndex > -1 And cmdOperator.SelectedIndex > -1 And txtSearchCriteria.Text.Trim().Length > 0 Then
+        If cmbFieldToAnalyze.SelectedIndex > -1 And cmbOperator.SelectedIndex > -1 And txtSearchCriteria.Text.Trim().Length > 0 Then
             SelectedFieldToAnalyze = cmbFieldToAnalyze.SelectedIndex
-            SelectedOperator = cmdOperator.SelectedIndex
+            SelectedOperator = cmbOperator.SelectedIndex
             SelectedSearchCriteria = txtSearchCriteria.Text.Trim()
             Canceled = False
             Me.Close()
@@ -37,7 +37,7 @@ Public Class AddEditAutoHangup
             Catch ex As Exception
             End Try
             Try
-                cmdOperator.SelectedIndex = SelectedOperator
+                cmbOperator.SelectedIndex = SelectedOperator
             Catch ex As Exception
             End Try
             Try
