@@ -38,7 +38,7 @@ Public Class ConfigAutoHangup
                     If (Not iSelectedFieldToAnalyze = -1 And Not iSelectedOperator = -1) Then
                         ' Each item keeps its row, since the rows not listed leave the list and table
                         ' positions apart.
-                        ListView1.Items.Add(GetAutoCorrectDescription(iSelectedFieldToAnalyze, iSelectedOperator, sSelectedSearchCriteria)).Tag = oDataRow
+                        ListView1.Items.Add(GetAutoHangupDescription(iSelectedFieldToAnalyze, iSelectedOperator, sSelectedSearchCriteria)).Tag = oDataRow
                     End If
                 Next
             End If
@@ -79,7 +79,7 @@ Public Class ConfigAutoHangup
                         IsDirty = True
                     End If
 
-                    oNewListViewItem = ListView1.Items.Add(GetAutoCorrectDescription(SelectedFieldToAnalyze, SelectedOperator, SelectedSearchCriteria))
+                    oNewListViewItem = ListView1.Items.Add(GetAutoHangupDescription(SelectedFieldToAnalyze, SelectedOperator, SelectedSearchCriteria))
                     If Not oNewListViewItem Is Nothing Then
                         oNewListViewItem.Tag = oNewDataRow
                         ' Only the new rule stays selected, so Edit and Delete act on it.
@@ -143,7 +143,7 @@ Public Class ConfigAutoHangup
                         oODR.Item("SelectedOperator") = SelectedOperator
                         oODR.Item("SelectedSearchCriteria") = SelectedSearchCriteria
                         IsDirty = True
-                        ListView1.SelectedItems.Item(0).Text = GetAutoCorrectDescription(SelectedFieldToAnalyze, SelectedOperator, SelectedSearchCriteria)
+                        ListView1.SelectedItems.Item(0).Text = GetAutoHangupDescription(SelectedFieldToAnalyze, SelectedOperator, SelectedSearchCriteria)
                         EnableDisableEditDelete()
                     End If
                 End If
@@ -193,7 +193,7 @@ Public Class ConfigAutoHangup
     ''' Phone Number. If it contains '555', then hang up on the caller." Returns Nothing if building
     ''' the text fails.
     ''' </summary>
-    Private Function GetAutoCorrectDescription(ByVal iSelectedFieldToAnalyze As Integer, ByVal iSelectedOperator As Integer, ByVal sSelectedSearchCriteria As String) As String
+    Private Function GetAutoHangupDescription(ByVal iSelectedFieldToAnalyze As Integer, ByVal iSelectedOperator As Integer, ByVal sSelectedSearchCriteria As String) As String
         Dim oSB As New System.Text.StringBuilder
         Try
             oSB.Append("Each time a telephone call arrives, analyze the ")
