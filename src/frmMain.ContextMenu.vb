@@ -351,11 +351,11 @@ Partial Public Class frmMain
         Dim NewRow As DataRow = Nothing
         Dim NewNameToUse As String = ""
         Dim NumberToSearchFor As String = String.Empty
-        Dim WindowTitleName As String = ""
+        Dim DefaultResponse As String = ""
         Try
-            WindowTitleName = Me.lvwRecentCalls.SelectedItems(0).SubItems(2).Text.ToUpper
+            DefaultResponse = Me.lvwRecentCalls.SelectedItems(0).SubItems(2).Text.ToUpper
             ' The number pre-fills the input box as its default response.
-            NewNameToUse = InputBox("What name should be displayed when calls from " & lvwRecentCalls.SelectedItems(0).SubItems(2).Text.ToUpper & " arrive?", , WindowTitleName)
+            NewNameToUse = InputBox("What name should be displayed when calls from " & lvwRecentCalls.SelectedItems(0).SubItems(2).Text.ToUpper & " arrive?", , DefaultResponse)
             If NewNameToUse.Trim <> "" Then
                 NewNameToUse = NewNameToUse.Trim.ToUpper
                 NewRow = dsAutoCorrect.Tables.Item(0).NewRow

@@ -116,7 +116,7 @@ Partial Public Class frmMain
     Private Sub ServerSocket_Close(ByVal IAR As IAsyncResult)
         Dim clientState As StateObject = Nothing
         Dim clientSocket As Socket = Nothing
-        Dim bytRead As Integer = 0
+        Dim i As Integer = 0
         Dim arryClients() As StateObject = Nothing
 
         Try
@@ -142,8 +142,8 @@ Partial Public Class frmMain
 
             If Not arryClientSockets Is Nothing Then
 
-                For bytRead = 0 To arryClientSockets.Length - 1
-                    If arryClientSockets(bytRead) Is Nothing OrElse Not arryClientSockets(bytRead).workSocket Is clientSocket Then
+                For i = 0 To arryClientSockets.Length - 1
+                    If arryClientSockets(i) Is Nothing OrElse Not arryClientSockets(i).workSocket Is clientSocket Then
 
                         ' Rebuild Array Minus the selected client's details
                         If Not arryClients Is Nothing Then
@@ -157,7 +157,7 @@ Partial Public Class frmMain
                         End If
 
                         ' Add client's details to array
-                        arryClients(UBound(arryClients)) = arryClientSockets(bytRead)
+                        arryClients(UBound(arryClients)) = arryClientSockets(i)
 
                     End If
                 Next
