@@ -23,21 +23,21 @@ Partial Public Class frmMain
 			lblStatusInfo.Text = "Connecting to " & gRemoteHost
 			lblStatusInfo.ForeColor = Color.LimeGreen
 			
-			GWC = CType(WebRequest.Create("http://" & gRemoteHost & ":1743/"), HttpWebRequest)
+			HostRequest = CType(WebRequest.Create("http://" & gRemoteHost & ":1743/"), HttpWebRequest)
 			If gProxyAddress <> "" Then
-				GWC.Proxy = New WebProxy(gProxyAddress, gProxyPort)
-				GWC.Proxy.Credentials = New NetworkCredential(gProxyUsername, gProxyPassword)
+				HostRequest.Proxy = New WebProxy(gProxyAddress, gProxyPort)
+				HostRequest.Proxy.Credentials = New NetworkCredential(gProxyUsername, gProxyPassword)
 			Else
-				GWC.Proxy = Nothing
+				HostRequest.Proxy = Nothing
 			End If
-			GWC.Method = "POST"
+			HostRequest.Method = "POST"
 			Body = System.Text.Encoding.ASCII.GetBytes("CREDENTIALS:Username=" & UserName & "&Password=" & Password)
-			GWC.ContentLength = Body.Length
-			RequestStream = GWC.GetRequestStream
+			HostRequest.ContentLength = Body.Length
+			RequestStream = HostRequest.GetRequestStream
 			RequestStream.Write(Body, 0, Body.Length)
 			RequestStream.Close()
 			
-			GWC.BeginGetResponse(New AsyncCallback(AddressOf WebRequestCallback), GWC)
+			HostRequest.BeginGetResponse(New AsyncCallback(AddressOf WebRequestCallback), HostRequest)
 		Catch ex As Exception
 			' A red status lets a click on it try again.
 			lblStatusInfo.Text = "Connection error"
@@ -130,7 +130,7 @@ Partial Public Class frmMain
 									Try : Request.ServicePoint.ConnectionLeaseTimeout = 0 : Catch : End Try
 									Try : Request.Abort() : Catch : End Try
 									Try : Request = Nothing : Catch : End Try
-									Try : GWC = Nothing : Catch : End Try
+									Try : HostRequest = Nothing : Catch : End Try
 									Try : Response.Close() : Catch : End Try
 									Try : Response = Nothing : Catch : End Try
 									frmGetCredentials.ShowDialog()
@@ -217,7 +217,7 @@ Partial Public Class frmMain
 					Try : Request.ServicePoint.ConnectionLeaseTimeout = 0 : Catch : End Try
 					Try : Request.Abort() : Catch : End Try
 					Try : Request = Nothing : Catch : End Try
-					Try : GWC = Nothing : Catch : End Try
+					Try : HostRequest = Nothing : Catch : End Try
 					Try : Response.Close() : Catch : End Try
 					Try : Response = Nothing : Catch : End Try
 					
@@ -252,7 +252,7 @@ Partial Public Class frmMain
 					Try : Request.ServicePoint.ConnectionLeaseTimeout = 0 : Catch : End Try
 					Try : Request.Abort() : Catch : End Try
 					Try : Request = Nothing : Catch : End Try
-					Try : GWC = Nothing : Catch : End Try
+					Try : HostRequest = Nothing : Catch : End Try
 					Try : Response.Close() : Catch : End Try
 					Try : Response = Nothing : Catch : End Try
 					
@@ -275,7 +275,7 @@ Partial Public Class frmMain
 					Try : Request.ServicePoint.ConnectionLeaseTimeout = 0 : Catch : End Try
 					Try : Request.Abort() : Catch : End Try
 					Try : Request = Nothing : Catch : End Try
-					Try : GWC = Nothing : Catch : End Try
+					Try : HostRequest = Nothing : Catch : End Try
 					Try : Response.Close() : Catch : End Try
 					Try : Response = Nothing : Catch : End Try
 					
@@ -300,7 +300,7 @@ Partial Public Class frmMain
 					Try : Request.ServicePoint.ConnectionLeaseTimeout = 0 : Catch : End Try
 					Try : Request.Abort() : Catch : End Try
 					Try : Request = Nothing : Catch : End Try
-					Try : GWC = Nothing : Catch : End Try
+					Try : HostRequest = Nothing : Catch : End Try
 					Try : Response.Close() : Catch : End Try
 					Try : Response = Nothing : Catch : End Try
 					
@@ -329,7 +329,7 @@ Partial Public Class frmMain
 						Try : Request.ServicePoint.ConnectionLeaseTimeout = 0 : Catch : End Try
 						Try : Request.Abort() : Catch : End Try
 						Try : Request = Nothing : Catch : End Try
-						Try : GWC = Nothing : Catch : End Try
+						Try : HostRequest = Nothing : Catch : End Try
 						Try : Response.Close() : Catch : End Try
 						Try : Response = Nothing : Catch : End Try
 						
@@ -359,7 +359,7 @@ Partial Public Class frmMain
 		Try : Request.ServicePoint.ConnectionLeaseTimeout = 0 : Catch : End Try
 		Try : Request.Abort() : Catch : End Try
 		Try : Request = Nothing : Catch : End Try
-		Try : GWC = Nothing : Catch : End Try
+		Try : HostRequest = Nothing : Catch : End Try
 		Try : Response.Close() : Catch : End Try
 		Try : Response = Nothing : Catch : End Try
 

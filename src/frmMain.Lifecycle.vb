@@ -109,9 +109,9 @@ Partial Public Class frmMain
                 End If
 
                 Try
-                    ' GWC may never have been created; the empty Catch covers that case as well as
-                    ' an abort that fails.
-                    GWC.Abort()
+                    ' HostRequest may never have been created; the empty Catch covers that case as
+                    ' well as an abort that fails.
+                    HostRequest.Abort()
                 Catch ex As Exception
                 End Try
 
@@ -392,8 +392,8 @@ Partial Public Class frmMain
         End Try
         Try
             ' A client's request to the host ends here, so that DoWaitForCalls does not leave it
-            ' reading beside the new one. GWC may never have been created.
-            GWC.Abort()
+            ' reading beside the new one. HostRequest may never have been created.
+            HostRequest.Abort()
         Catch ex As Exception
         End Try
         ' A red status lets a click on it start monitoring again.

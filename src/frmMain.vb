@@ -42,7 +42,7 @@ Partial Public Class frmMain
     ''' Dim at class level declares a Private field, and it holds Nothing until a request is
     ''' created.
     ''' </summary>
-    Dim GWC As System.Net.HttpWebRequest
+    Dim HostRequest As System.Net.HttpWebRequest
 
     Private sckListener As System.Net.Sockets.Socket
 
