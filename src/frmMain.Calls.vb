@@ -242,14 +242,6 @@ Partial Public Class frmMain
 
         End Select
 
-        Try
-            Dim tHandleRING As Threading.Thread
-
-            tHandleRING = Nothing
-        Catch ex As Exception
-
-        End Try
-
     End Sub
 
 
@@ -532,17 +524,13 @@ Partial Public Class frmMain
 
     Private Sub frmMain_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
 
-        Dim lngNewX As Integer = 0
-
         'Only move if the mouse is held down
         If e.Button = Windows.Forms.MouseButtons.Left Then
             IsMovingWindow = True
             ' The form stays pinned to the right edge of the primary screen. Only Y follows the
             ' cursor, offset by LastMouseDownY.
-            lngNewX = Screen.PrimaryScreen.Bounds.Right
-
             Dim pt As New Point
-            pt.X = lngNewX - MyBase.Width
+            pt.X = Screen.PrimaryScreen.Bounds.Right - MyBase.Width
             pt.Y = Cursor.Position.Y - LastMouseDownY
 
             'The form position needs to be onscreen
@@ -742,7 +730,6 @@ Partial Public Class frmMain
         Catch ex As ExecutionEngineException
 
         End Try
-        tmpClientSockets = Nothing
         tmpClientSockets = Nothing
     End Sub
 

@@ -322,7 +322,6 @@ Partial Public Class frmMain
 
     Private Sub ChangeNameToSomethingElseToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChangeNameToSomethingElseToolStripMenuItem.Click
         Dim NewRow As DataRow = Nothing
-        Dim NameToSearchFor As String = ""
         Dim NewNameToUse As String = String.Empty
         Try
             ' InputBox returns an empty string on Cancel, so Cancel and blank input both add no
@@ -350,7 +349,6 @@ Partial Public Class frmMain
     Private Sub ChangeNUMBERToSomethingElseToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChangeNUMBERToSomethingElseToolStripMenuItem.Click
         Dim NewRow As DataRow = Nothing
         Dim NewNameToUse As String = ""
-        Dim NumberToSearchFor As String = String.Empty
         Dim DefaultResponse As String = ""
         Try
             DefaultResponse = Me.lvwRecentCalls.SelectedItems(0).SubItems(2).Text.ToUpper

@@ -20,7 +20,6 @@ Partial Public Class frmMain
         ' This is used to baypass when someone prematurely moves to the next screen
         ' before the timer fires to autohide this toolbar.
         Dim X As Integer = Me.PointToClient(Cursor.Position).X
-        Dim Y As Integer = Me.PointToClient(Cursor.Position).Y
 
         If X < 16 Then ShowStatus()
     End Sub

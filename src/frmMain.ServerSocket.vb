@@ -11,10 +11,8 @@ Partial Public Class frmMain
 
         Dim arryLoginInfo() As String
         Dim stsClient As StateObject
-        Dim bytBuffer(0) As Byte
         Dim bytRead As Integer
         Dim clientSocket As Socket = Nothing
-        Dim bytTemp(1023) As Byte
         Dim strData As String
         Dim clientState As StateObject
 
