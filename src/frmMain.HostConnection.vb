@@ -5,7 +5,6 @@ Imports System.Net
 Imports System.Threading
 Imports System.IO
 Imports Microsoft.VisualBasic
-Imports CrystalDecisions.CrystalReports.Engine
 
 Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form
@@ -151,7 +150,7 @@ Partial Public Class frmMain
 										' A thread start takes a single argument, so the user name
 										' and password are passed as one string separated by
 										' Chr(0).
-										NewThread.Start(CStr(ClientUserName & Chr(0) & PasswordAttempt))
+										NewThread.Start(ClientUserName & Chr(0) & PasswordAttempt)
 										
 										'Exit the current thread
 										Exit Sub 'This thread must die so the other can start
@@ -177,7 +176,7 @@ Partial Public Class frmMain
 									System.Threading.Thread.Sleep(5500)
 									WebClientFirstTimeConnect = True
 									NewThread = New Thread(AddressOf ThreadedConnectToHostWithArgs)
-									NewThread.Start(CStr(LastAttemptedClientUserName & Chr(0) & LastAttemptedClientPassword))
+									NewThread.Start(LastAttemptedClientUserName & Chr(0) & LastAttemptedClientPassword)
 									NewThread = Nothing
 									imgRunning.Visible = False
 									lblStatusInfo.ForeColor = Color.LimeGreen

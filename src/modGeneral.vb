@@ -157,7 +157,7 @@ Module modGeneral
             'SEND A AT-COMMAND TO THE SPECIFIED MODEM
             If MSCommCtrl.IsOpen = True Then
                 ' WriteLine also appends the port's NewLine after this CR LF.
-                MSCommCtrl.WriteLine(ATCommand & Chr(13) & Chr(10))
+                MSCommCtrl.WriteLine(ATCommand & vbCrLf)
                 SendATCommand = True
             End If
         Catch ex As Exception
@@ -203,7 +203,7 @@ Module modGeneral
                                 gConfig_PortSpeed = CInt(tmpRow("PortSpeed").ToString)
                             End If
                             If Not (IsDBNull(tmpRow("CIDEnableCommand"))) Then
-                                gConfig_CIDEnableCommand = CStr(tmpRow("CIDEnableCommand").ToString)
+                                gConfig_CIDEnableCommand = tmpRow("CIDEnableCommand").ToString
                             End If
                             If Not (IsDBNull(tmpRow("ActAsClient"))) Then
                                 gActingAsClient = CBool(tmpRow("ActAsClient").ToString)
@@ -319,13 +319,6 @@ Module modGeneral
                 If My.Resources.Resource1.RING.Read(bBuffer, 0, bBuffer.Length) = bBuffer.Length Then
                     fs.Write(bBuffer, 0, bBuffer.Length)
 
-                    'RELEASE MEMORY ALLOCATION
-                    Try
-                        bBuffer = Nothing
-                    Catch ex As Exception
-                        'DO NOTHING
-                    End Try
-
                     'RELEASE MEMORY ALLOCATIONS
                     Try
                         bBuffer = Nothing
@@ -359,11 +352,6 @@ Module modGeneral
         End Try
 
         'RELEASE MEMORY ALLOCATIONS
-        Try
-            bBuffer = Nothing
-        Catch ex As Exception
-            'DO NOTHING
-        End Try
         Try
             bBuffer = Nothing
         Catch ex As Exception
@@ -544,9 +532,9 @@ Module modGeneral
                             ' the AM/PM text change with regional settings. Month and hour are not
                             ' padded, but day, minutes and seconds are, as in 2:05:09 PM, so
                             ' criteria must be written the same way.
-                            tmpCheckValue = Format(CDate(PCI.CallDateTime), "M/dd/yyyy").ToString
+                            tmpCheckValue = Format(CDate(PCI.CallDateTime), "M/dd/yyyy")
                         Case 3
-                            tmpCheckValue = Format(CDate(PCI.CallDateTime), "h:mm:ss tt").ToString
+                            tmpCheckValue = Format(CDate(PCI.CallDateTime), "h:mm:ss tt")
                     End Select
 
                     Select Case tmpOperator
@@ -664,9 +652,9 @@ Module modGeneral
                         Case 1
                             tmpCheckValue = PCI.CallerPhoneNumber
                         Case 2
-                            tmpCheckValue = Format(CDate(PCI.CallDateTime), "M/dd/yyyy").ToString
+                            tmpCheckValue = Format(CDate(PCI.CallDateTime), "M/dd/yyyy")
                         Case 3
-                            tmpCheckValue = Format(CDate(PCI.CallDateTime), "h:mm:ss tt").ToString
+                            tmpCheckValue = Format(CDate(PCI.CallDateTime), "h:mm:ss tt")
                     End Select
 
                     Select Case tmpOperator
