@@ -24,24 +24,14 @@ Partial Public Class frmMain
     Friend WithEvents picLandscapeBillingAdvertisement As System.Windows.Forms.PictureBox
     Friend WithEvents picMelneNiaAdvertisement As System.Windows.Forms.PictureBox
 
-    ''' <summary>
-    ''' Boolean fields start False, so this reads False until set explicitly.
-    ''' </summary>
     Private DoneLoading As Boolean
 
-    ''' <summary>
-    ''' The explicit False matches the default value and only documents the starting state.
-    ''' </summary>
     Private WindowsIsShuttingDown As Boolean = False
 
     Private SerialData As String
     Private InDelayHideStatusFunction As Boolean
     Private IgnoreMeMouseInOutEvents As Boolean = False
 
-    ''' <summary>
-    ''' Dim at class level declares a Private field, and it holds Nothing until a request is
-    ''' created.
-    ''' </summary>
     Dim HostRequest As System.Net.HttpWebRequest
 
     Private sckListener As System.Net.Sockets.Socket
@@ -68,10 +58,6 @@ Partial Public Class frmMain
     Private LastValidClientUserName As String
     Private LastValidClientPassword As String
 
-    ''' <summary>
-    ''' InitializeComponent must run before any other member, because every WithEvents control field
-    ''' is Nothing until it creates them.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
