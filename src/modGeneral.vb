@@ -485,7 +485,7 @@ Module modGeneral
         Dim tmpOperator As Integer
         Dim tmpCriteria As String
         Dim tmpFieldToChange As Integer
-        Dim tmpNewName As String
+        Dim tmpOutputValue As String
         Dim runAutoCorrect As Boolean
         Dim tmpDR As DataRow
 
@@ -499,7 +499,7 @@ Module modGeneral
                 tmpOperator = -1
                 tmpCriteria = ""
                 tmpFieldToChange = -1
-                tmpNewName = ""
+                tmpOutputValue = ""
                 runAutoCorrect = False
 
                 'GET DATA FROM THE AUTO-CORRECT ROW
@@ -516,7 +516,7 @@ Module modGeneral
                     tmpFieldToChange = CType(tmpDR("SelectedFieldToChange"), Int32)
                 End If
                 If Not (IsDBNull(tmpDR("SelectedOutputValue"))) Then
-                    tmpNewName = CType(tmpDR("SelectedOutputValue"), String)
+                    tmpOutputValue = CType(tmpDR("SelectedOutputValue"), String)
                 End If
 
                 ' A rule runs only when the field, operator and target are all present. A value of
@@ -569,37 +569,37 @@ Module modGeneral
                                 ' holding the output of the earlier rule, not the name the modem
                                 ' sent.
                                 PCI.OriginalName = PCI.CallerName
-                                PCI.CallerName = tmpNewName
+                                PCI.CallerName = tmpOutputValue
                             Case 1
                                 PCI.AutoCorrectPhoneNumber = True
                                 PCI.OriginalPhoneNumber = PCI.CallerPhoneNumber
-                                PCI.CallerPhoneNumber = tmpNewName
+                                PCI.CallerPhoneNumber = tmpOutputValue
                             Case 2
-                                If IsDate(tmpNewName) Then
+                                If IsDate(tmpOutputValue) Then
                                     ' The time part is kept only when it is not exactly midnight.
                                     ' For a call at 2:05:09 PM, a new date D gives "D 2:05:09 PM".
                                     ' A value that is not a date replaces CallDateTime whole, and
                                     ' later CDate calls on it will throw.
                                     If CType(PCI.CallDateTime, DateTime).Hour > 0 Or CType(PCI.CallDateTime, DateTime).Minute > 0 Or CType(PCI.CallDateTime, DateTime).Second > 0 Then
-                                        PCI.CallDateTime = tmpNewName & " " & Format((CDate(PCI.CallDateTime)), "h:mm:ss tt")
+                                        PCI.CallDateTime = tmpOutputValue & " " & Format((CDate(PCI.CallDateTime)), "h:mm:ss tt")
                                     Else
-                                        PCI.CallDateTime = tmpNewName
+                                        PCI.CallDateTime = tmpOutputValue
                                     End If
                                 Else
-                                    PCI.CallDateTime = tmpNewName
+                                    PCI.CallDateTime = tmpOutputValue
                                 End If
                             Case 3
-                                If IsDate(tmpNewName) Then
+                                If IsDate(tmpOutputValue) Then
                                     ' Month and Day are at least 1 for any DateTime, so this test
                                     ' always passes and the call's date is always kept in front of
                                     ' the new time.
                                     If CType(PCI.CallDateTime, DateTime).Month > 0 Or CType(PCI.CallDateTime, DateTime).Day > 0 Or CType(PCI.CallDateTime, DateTime).Year > 0 Then
-                                        PCI.CallDateTime = Format((CDate(PCI.CallDateTime)), "M/dd/yyyy") & " " & tmpNewName
+                                        PCI.CallDateTime = Format((CDate(PCI.CallDateTime)), "M/dd/yyyy") & " " & tmpOutputValue
                                     Else
-                                        PCI.CallDateTime = tmpNewName
+                                        PCI.CallDateTime = tmpOutputValue
                                     End If
                                 Else
-                                    PCI.CallDateTime = tmpNewName
+                                    PCI.CallDateTime = tmpOutputValue
                                 End If
                         End Select
                     End If
